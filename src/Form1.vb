@@ -397,7 +397,7 @@ Public Class Form1
             ' OpenSubKey returns Nothing when the key is absent, so Close throws and the Catch
             ' disables the button. Enabling before Close means the button stays enabled only when
             ' the key exists.
-            GreenTreeKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("\GreenTree_ActiveControlPak\Version_1\SerialNumber\", True)
+            GreenTreeKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("GreenTree_ActiveControlPak\Version_1\SerialNumber\", True)
             btnGreenTree.Enabled = True
             GreenTreeKey.Close()
         Catch ex As Exception
@@ -415,7 +415,7 @@ Public Class Form1
         
         Try
             Dim GreenTreeKey As Microsoft.Win32.RegistryKey
-            GreenTreeKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("\GreenTree_ActiveControlPak\Version_1\SerialNumber\", True)
+            GreenTreeKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("GreenTree_ActiveControlPak\Version_1\SerialNumber\", True)
             Dim GreenTreeSecurity As New System.Security.AccessControl.RegistrySecurity
             Dim GreenTreeAccessRight As System.Security.AccessControl.RegistryAccessRule
             Dim userRights As String = String.Empty
