@@ -49,13 +49,14 @@ Public Class FormTests
             Assert.Equal({"Success"}, Click(form, "btnOracle"))
             Assert.False(Find(form, "btnOracle").Enabled)
         End Using
+        Dim trace = ReadTrace()
         Assert.Equal("AMERICAN_AMERICA.WE8MSWIN1252", GetValue(Registry.LocalMachine, Client32, "NLS_LANG"))
         Assert.Equal("AMERICAN_AMERICA.WE8MSWIN1252", GetValue(Registry.LocalMachine, Client64, "NLS_LANG"))
         Assert.Equal("american_america.we8mswin1252", GetValue(Registry.LocalMachine, "SOFTWARE\ORACLE\KEY_OraClient10g_home1", "NLS_LANG"))
         Assert.Equal("FRENCH_CANADA.WE8ISO8859P1", GetValue(Registry.LocalMachine, "SOFTWARE\ORACLE\ODP.NET", "NLS_LANG"))
-        Assert.Contains("NLS_LANG parameter of key HKEY_LOCAL_MACHINE\SOFTWARE\ORACLE\key_oraclient11g_home1 changed", ReadTrace())
-        Assert.Contains("NLS_LANG parameter of key HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\ORACLE\key_oradb12c_home1 changed", ReadTrace())
-        Assert.DoesNotContain("key_oraclient10g_home1 changed", ReadTrace())
+        Assert.Contains("NLS_LANG parameter of key HKEY_LOCAL_MACHINE\SOFTWARE\ORACLE\key_oraclient11g_home1 changed", trace)
+        Assert.Contains("NLS_LANG parameter of key HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\ORACLE\key_oradb12c_home1 changed", trace)
+        Assert.DoesNotContain("key_oraclient10g_home1 changed", trace)
     End Sub
 
     <Fact>
@@ -77,10 +78,11 @@ Public Class FormTests
             Assert.True(Find(form, "btnDllRegistration").Enabled)
             Assert.Equal({"Success"}, Click(form, "btnDllRegistration"))
         End Using
-        Assert.Contains("Registring DLL < " & good & " > : OK !", ReadTrace())
-        Assert.Contains("Registring DLL < " & ocx & " > : OK !", ReadTrace())
-        Assert.Contains("Registring DLL < " & bad & " > : regsvr32.exe: " & bad & " is missing or is not a Windows image.", ReadTrace())
-        Assert.Contains("Registring DLL < " & badAssembly & " > : regasm.exe: " & badAssembly & " is missing", ReadTrace())
+        Dim trace = ReadTrace()
+        Assert.Contains("Registring DLL < " & good & " > : OK !", trace)
+        Assert.Contains("Registring DLL < " & ocx & " > : OK !", trace)
+        Assert.Contains("Registring DLL < " & bad & " > : regsvr32.exe: " & bad & " is missing or is not a Windows image.", trace)
+        Assert.Contains("Registring DLL < " & badAssembly & " > : regasm.exe: " & badAssembly & " is missing", trace)
     End Sub
 
     <Fact>
@@ -135,8 +137,9 @@ Public Class FormTests
         Dim program As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FixRegistry.exe") & """") With {.UseShellExecute = False}
         program.EnvironmentVariables("LANG") = "fr_CA.UTF-8"
         Using started = Process.Start(program)
-            Assert.True(WaitFor(Function() ReadTrace().Contains("Vérification de la présence des applications Garrirex.")))
-            started.Kill()
+            Dim startedUp = WaitFor(Function() ReadTrace().Contains("Vérification de la présence des applications Garrirex."))
+            If Not started.HasExited Then started.Kill()
+            Assert.True(startedUp)
         End Using
         Assert.Contains("Démarrage de l'application FixRegistry par l'usager", ReadTrace())
     End Sub
