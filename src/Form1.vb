@@ -103,10 +103,10 @@ Public Class Form1
             For Each sSubkey As String In subKeys
                 ' HKEY_USERS holds only loaded profiles, and each SID has a "<SID>_Classes"
                 ' sibling with no Control Panel key. A remaining key without Control
-                ' Panel\International opens as Nothing, and the throw ends the loop for every
-                ' later profile.
+                ' Panel\International, such as a service account's, opens as Nothing and is skipped.
                 If Not sSubkey.Contains("_Classes") Then
                     Dim InternationalkKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.Users.OpenSubKey(sSubkey & "\Control Panel\International\", True)
+                    If InternationalkKey Is Nothing Then Continue For
                     InternationalkKey.SetValue("sDecimal", ".")
                     InternationalkKey.SetValue("sMonDecimalSep", ".")
                     ' With these values, 9:05:07 PM displays as "21:05:07". The empty s1159 and
@@ -175,15 +175,14 @@ Public Class Form1
                     NlsLangKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(SoftwareOracleKey & subkey & "\", True)
                     ' The match is a case-insensitive substring test, so a value such as
                     ' "american_america.we8mswin1252" counts as already set. A client key without
-                    ' NLS_LANG returns Nothing here and throws, which ends the scan of this hive
-                    ' in the Catch below.
-                    If Not NlsLangKey.GetValue(NlsKey).ToString.ToUpper.Contains(NlsOracle.ToUpper) Then
+                    ' NLS_LANG reads as empty, so it counts as one to set.
+                    If Not NlsLangKey.GetValue(NlsKey, String.Empty).ToString.ToUpper.Contains(NlsOracle.ToUpper) Then
                         nOccurences += 1
                     End If
                     If Language.Contains("fr") Then
-                        WriteLog("Valeur de la clé NLS_LANG : " & NlsLangKey.GetValue(NlsKey).ToString)
+                        WriteLog("Valeur de la clé NLS_LANG : " & NlsLangKey.GetValue(NlsKey, String.Empty).ToString)
                     Else
-                        WriteLog("Value of NLS_LANG key : " & NlsLangKey.GetValue(NlsKey).ToString)
+                        WriteLog("Value of NLS_LANG key : " & NlsLangKey.GetValue(NlsKey, String.Empty).ToString)
                     End If
                     NlsLangKey.Close()
                 End If
@@ -214,13 +213,13 @@ Public Class Form1
                     End If
                     Dim NlsLangKey As Microsoft.Win32.RegistryKey
                     NlsLangKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(SoftwareWow64OracleKey & subkey & "\", True)
-                    If Not NlsLangKey.GetValue(NlsKey).ToString.ToUpper.Contains(NlsOracle.ToUpper) Then
+                    If Not NlsLangKey.GetValue(NlsKey, String.Empty).ToString.ToUpper.Contains(NlsOracle.ToUpper) Then
                         nOccurences += 1
                     End If
                     If Language.Contains("fr") Then
-                        WriteLog("Valeur de la clé NLS_LANG : " & NlsLangKey.GetValue(NlsKey).ToString)
+                        WriteLog("Valeur de la clé NLS_LANG : " & NlsLangKey.GetValue(NlsKey, String.Empty).ToString)
                     Else
-                        WriteLog("Value of NLS_LANG key : " & NlsLangKey.GetValue(NlsKey).ToString)
+                        WriteLog("Value of NLS_LANG key : " & NlsLangKey.GetValue(NlsKey, String.Empty).ToString)
                     End If
                     NlsLangKey.Close()
                 End If
@@ -244,7 +243,7 @@ Public Class Form1
 
     ''' <summary>
     ''' Runs a program hidden and returns a two-element array: index 0 holds stdout and index 1
-    ''' holds stderr.
+    ''' holds stderr, or, when the program fails with nothing there, its stdout or exit code.
     ''' </summary>
     Public Function ExecuteCommand(ByVal filename As String, ByVal arguments As String, ByVal CreateNoWindow As Boolean) As String()
         Dim myProcess = New Process()
@@ -258,7 +257,11 @@ Public Class Form1
         End With
         myProcess.Start()
         ' The priority can only be set once the process is running, so this must follow Start.
-        myProcess.PriorityClass = ProcessPriorityClass.BelowNormal
+        ' A program that has already ended, such as a quick failure, is left as it is.
+        Try
+            myProcess.PriorityClass = ProcessPriorityClass.BelowNormal
+        Catch ex As InvalidOperationException
+        End Try
 
         Dim OutputMessage As String
         ' ReadToEnd blocks until the child closes stdout, so the UI thread waits for each command
@@ -267,6 +270,12 @@ Public Class Form1
 
         Dim ErrorMessage As String
         ErrorMessage = myProcess.StandardError.ReadToEnd
+
+        ' Silent regsvr32 tells of a failure by its exit code alone, and regasm on stdout.
+        myProcess.WaitForExit()
+        If myProcess.ExitCode <> 0 AndAlso ErrorMessage = String.Empty Then
+            ErrorMessage = If(OutputMessage.Trim <> String.Empty, OutputMessage.Trim, If(Language.Contains("fr"), "Code de sortie ", "Exit code ") & myProcess.ExitCode)
+        End If
 
         myProcess.Dispose()
 
@@ -303,7 +312,7 @@ Public Class Form1
                 If subkey.ToLower.Contains("oraclient") Or subkey.ToLower.Contains("oradb") Then
                     Dim NlsLangKey As Microsoft.Win32.RegistryKey
                     NlsLangKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(SoftwareOracleKey & subkey & "\", True)
-                    If Not NlsLangKey.GetValue(NlsKey).ToString.ToUpper.Contains(NlsOracle.ToUpper) Then
+                    If Not NlsLangKey.GetValue(NlsKey, String.Empty).ToString.ToUpper.Contains(NlsOracle.ToUpper) Then
                         NlsLangKey.SetValue(NlsKey, NlsOracle)
 
                         If Language.Contains("fr") Then
@@ -328,7 +337,7 @@ Public Class Form1
                 If subkey.ToLower.Contains("oraclient") Or subkey.ToLower.Contains("oradb") Then
                     Dim NlsLangKey As Microsoft.Win32.RegistryKey
                     NlsLangKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(SoftwareWow64OracleKey & subkey & "\", True)
-                    If Not NlsLangKey.GetValue(NlsKey).ToString.ToUpper.Contains(NlsOracle.ToUpper) Then
+                    If Not NlsLangKey.GetValue(NlsKey, String.Empty).ToString.ToUpper.Contains(NlsOracle.ToUpper) Then
                         NlsLangKey.SetValue(NlsKey, NlsOracle)
 
                         If Language.Contains("fr") Then
@@ -488,8 +497,7 @@ Public Class Form1
                     ' /s suppresses regsvr32's dialogs, so the loop does not stop at each file.
                     retVal = ExecuteCommand("regsvr32.exe", """" & dllFile.ToString & """ /s", True)
                 End If
-                ' An empty stderr is taken as success; anything written there is logged as the
-                ' result.
+                ' An empty error is taken as success; any error is logged as the result.
                 If retVal(1) = String.Empty Then
                     If Language.Contains("fr") Then
                         WriteLog("Enregistrement du DLL < " & dllFile & " > : OK !")

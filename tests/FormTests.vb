@@ -81,7 +81,7 @@ Public Class FormTests
         Dim trace = ReadTrace()
         Assert.Contains("Registring DLL < " & good & " > : OK !", trace)
         Assert.Contains("Registring DLL < " & ocx & " > : OK !", trace)
-        Assert.Contains("Registring DLL < " & bad & " > : regsvr32.exe: " & bad & " is missing or is not a Windows image.", trace)
+        Assert.Contains("Registring DLL < " & bad & " > : Exit code 1", trace)
         Assert.Contains("Registring DLL < " & badAssembly & " > : regasm.exe: " & badAssembly & " is missing", trace)
     End Sub
 
