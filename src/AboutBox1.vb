@@ -7,8 +7,4 @@ Public NotInheritable Class AboutBox1
         lblCompanyName.Text = My.Application.Info.CompanyName
     End Sub
 
-    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
-        Me.Close()
-    End Sub
-
 End Class
