@@ -29,7 +29,7 @@ Partial Class Form1
         Me.btnIPv6OverIPv4 = New System.Windows.Forms.Button()
         Me.btnIPv4OverIPv6 = New System.Windows.Forms.Button()
         Me.pbLogo = New System.Windows.Forms.PictureBox()
-        Me.lblInternatioal = New System.Windows.Forms.Label()
+        Me.lblInternational = New System.Windows.Forms.Label()
         Me.gbMain = New System.Windows.Forms.GroupBox()
         Me.lblIpv6OriginalSetting = New System.Windows.Forms.Label()
         Me.lblIpv4ToIpv6 = New System.Windows.Forms.Label()
@@ -99,14 +99,14 @@ Partial Class Form1
         Me.pbLogo.TabIndex = 9
         Me.pbLogo.TabStop = False
         '
-        'lblInternatioal
+        'lblInternational
         '
-        Me.lblInternatioal.AutoSize = True
-        Me.lblInternatioal.Location = New System.Drawing.Point(6, 22)
-        Me.lblInternatioal.Name = "lblInternatioal"
-        Me.lblInternatioal.Size = New System.Drawing.Size(111, 13)
-        Me.lblInternatioal.TabIndex = 10
-        Me.lblInternatioal.Text = "Internationals Settings"
+        Me.lblInternational.AutoSize = True
+        Me.lblInternational.Location = New System.Drawing.Point(6, 22)
+        Me.lblInternational.Name = "lblInternational"
+        Me.lblInternational.Size = New System.Drawing.Size(111, 13)
+        Me.lblInternational.TabIndex = 10
+        Me.lblInternational.Text = "Internationals Settings"
         '
         'gbMain
         '
@@ -120,7 +120,7 @@ Partial Class Form1
         Me.gbMain.Controls.Add(Me.btnDllRegistration)
         Me.gbMain.Controls.Add(Me.lblNlsLang)
         Me.gbMain.Controls.Add(Me.btnInternationalSettings)
-        Me.gbMain.Controls.Add(Me.lblInternatioal)
+        Me.gbMain.Controls.Add(Me.lblInternational)
         Me.gbMain.Controls.Add(Me.btnOracle)
         Me.gbMain.Location = New System.Drawing.Point(13, 67)
         Me.gbMain.Name = "gbMain"
@@ -238,7 +238,7 @@ Partial Class Form1
     Friend WithEvents btnOracle As System.Windows.Forms.Button
     Friend WithEvents btnIPv6OverIPv4 As System.Windows.Forms.Button
     Friend WithEvents btnIPv4OverIPv6 As System.Windows.Forms.Button
-    Friend WithEvents lblInternatioal As System.Windows.Forms.Label
+    Friend WithEvents lblInternational As System.Windows.Forms.Label
     Friend WithEvents gbMain As System.Windows.Forms.GroupBox
     Friend WithEvents lblIpv6OriginalSetting As System.Windows.Forms.Label
     Friend WithEvents lblIpv4ToIpv6 As System.Windows.Forms.Label

@@ -38,7 +38,7 @@ Public Class Form1
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then
             If Language.Contains("fr") Then
                 WriteLog("Démarrage de l'application FixRegistry par l'usager < " & My.User.Name & " >")
-                lblInternatioal.Text = "Paramètres internationaux"
+                lblInternational.Text = "Paramètres internationaux"
                 lblNlsLang.Text = "Paramètre NLS_LANG du client Oracle"
                 lblDllRegistration.Text = "Enregistrement des DLL Garrirex"
                 lblGreenTree.Text = "Patch pour l'installation GreenTree"
