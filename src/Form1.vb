@@ -97,25 +97,24 @@ Public Class Form1
 
         Try
 
-            Dim hkcu As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.Users
-            Dim subKeys() As String = hkcu.GetSubKeyNames
+            Dim subKeys() As String = Microsoft.Win32.Registry.Users.GetSubKeyNames
 
             For Each sSubkey As String In subKeys
                 ' HKEY_USERS holds only loaded profiles, and each SID has a "<SID>_Classes"
                 ' sibling with no Control Panel key. A remaining key without Control
                 ' Panel\International, such as a service account's, opens as Nothing and is skipped.
                 If Not sSubkey.Contains("_Classes") Then
-                    Dim InternationalkKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.Users.OpenSubKey(sSubkey & "\Control Panel\International\", True)
-                    If InternationalkKey Is Nothing Then Continue For
-                    InternationalkKey.SetValue("sDecimal", ".")
-                    InternationalkKey.SetValue("sMonDecimalSep", ".")
+                    Dim InternationalKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.Users.OpenSubKey(sSubkey & "\Control Panel\International\", True)
+                    If InternationalKey Is Nothing Then Continue For
+                    InternationalKey.SetValue("sDecimal", ".")
+                    InternationalKey.SetValue("sMonDecimalSep", ".")
                     ' With these values, 9:05:07 PM displays as "21:05:07". The empty s1159 and
                     ' s2359 values clear the AM/PM designators.
-                    InternationalkKey.SetValue("sShortDate", "yyyy-MM-dd")
-                    InternationalkKey.SetValue("sTimeFormat", "HH:mm:ss")
-                    InternationalkKey.SetValue("s1159", "")
-                    InternationalkKey.SetValue("s2359", "")
-                    InternationalkKey.Close()
+                    InternationalKey.SetValue("sShortDate", "yyyy-MM-dd")
+                    InternationalKey.SetValue("sTimeFormat", "HH:mm:ss")
+                    InternationalKey.SetValue("s1159", "")
+                    InternationalKey.SetValue("s2359", "")
+                    InternationalKey.Close()
                     If Language.Contains("fr") Then
                         WriteLog("Modification de la clé < HKEY_USERS\" & sSubkey & " > terminée.")
                     Else
