@@ -278,11 +278,7 @@ Public Class Form1
 
         myProcess.Dispose()
 
-        ' The bound 1 gives two elements, indexes 0 and 1.
-        Dim commResults = New String(1) {}
-        commResults(0) = OutputMessage
-        commResults(1) = ErrorMessage
-        Return commResults
+        Return {OutputMessage, ErrorMessage}
     End Function
 
     Private Sub btnInterrogation_Click(sender As Object, e As EventArgs) Handles btnInterrogation.Click
@@ -485,16 +481,16 @@ Public Class Form1
                 ' These three assemblies go through regasm with /codebase /tlb, and every other
                 ' DLL goes through regsvr32. The test is a substring match on the whole lowercased
                 ' path, so any path containing one of these names takes the regasm route.
-                If (dllFile.ToString.ToLower.Contains("garrirex.cadnetworking.dll")) Or _
+                If (dllFile.ToLower.Contains("garrirex.cadnetworking.dll")) Or _
                     (dllFile.ToLower.Contains("garrirexsecurity.dll")) Or _
                    (dllFile.ToLower.Contains("garrirex.com.proqa.dll")) Then
 
                     ' This is the 32-bit Framework v4 regasm, so the type library and codebase
                     ' entries land in the 32-bit registry view.
-                    retVal = ExecuteCommand("C:\Windows\Microsoft.NET\Framework\v4.0.30319\regasm.exe", """" & dllFile.ToString & """ /codebase /tlb", True)
+                    retVal = ExecuteCommand("C:\Windows\Microsoft.NET\Framework\v4.0.30319\regasm.exe", """" & dllFile & """ /codebase /tlb", True)
                 Else
                     ' /s suppresses regsvr32's dialogs, so the loop does not stop at each file.
-                    retVal = ExecuteCommand("regsvr32.exe", """" & dllFile.ToString & """ /s", True)
+                    retVal = ExecuteCommand("regsvr32.exe", """" & dllFile & """ /s", True)
                 End If
                 ' An empty error is taken as success; any error is logged as the result.
                 If retVal(1) = String.Empty Then
@@ -519,7 +515,7 @@ Public Class Form1
         Try
             ' OCX files always go through regsvr32 in silent mode.
             For Each ocxFile In ocxs
-                Dim retVal As String() = ExecuteCommand("regsvr32.exe", """" & ocxFile.ToString & """ /s", True)
+                Dim retVal As String() = ExecuteCommand("regsvr32.exe", """" & ocxFile & """ /s", True)
                 If retVal(1) = String.Empty Then
                     If Language.Contains("fr") Then
                         WriteLog("Enregistrement du DLL < " & ocxFile & " > : OK !")
